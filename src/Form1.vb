@@ -124,7 +124,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub NumericUpDown1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub NumericUpDown1_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NumericUpDown1.ValueChanged
         If _load Then Exit Sub
 
         Timer1.Interval = NumericUpDown1.Value * 1000
