@@ -19,6 +19,7 @@ Public Class Form_Opcje
         DGV_Opcje.Columns.Add("Parametr", "Parametr")
         DGV_Opcje.Columns.Add("Wartosc", "Wartość")
         DGV_Opcje.Columns(0).ReadOnly = True
+        DGV_Opcje.Columns(0).AutoSizeMode = DataGridViewAutoSizeColumnMode.AllCells
         Button_Zapisz.Text = "Zapisz"
         Button_Zapisz.Dock = DockStyle.Bottom
         Button_Anuluj.Text = "Anuluj"
