@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 ''' <summary>
 ''' The database connection of the program and the queries that run over it.
 ''' </summary>

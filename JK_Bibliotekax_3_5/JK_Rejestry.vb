@@ -1,4 +1,3 @@
-Imports Microsoft.Win32
 ''' <summary>
 ''' Settings of the program: one key per program under HKCU\Software, a value per setting.
 ''' </summary>

@@ -4,9 +4,6 @@
 ' sets, row counts, errors) and runs each batch on one SQLite file, after rewriting the T-SQL forms
 ' that the program sends. A new file gets the tables of Subiekt.sql.
 ' Usage: mono SerwerSQL.exe PORT [FILE]   (FILE defaults to subiekt.sqlite)
-Imports System.Net
-Imports System.Net.Sockets
-Imports Mono.Data.Sqlite
 
 Module SerwerSQL
     Private Baza As SqliteConnection

@@ -1,6 +1,3 @@
-Imports System.Net
-Imports System.Net.Sockets
-Imports Microsoft.Win32
 ''' <summary>
 ''' A test's own world: empty settings (HOME is the test run's own), a folder, and the SQL Server stand-in on a free port
 ''' over a new database file in that folder, saved as the connection of the program.

@@ -1,4 +1,3 @@
-Imports System.Reflection
 ''' <summary>
 ''' The jobs of the program, run through Form1, the library and the SQL Server stand-in.
 ''' </summary>
@@ -16,9 +15,14 @@ Public Class Testy
         JK_Rejestry.Rejestr_Zapisz("Nazwa ceny buy_price_netto", "zakupu")
     End Sub
 
-    Private Sub Dodaj_Towar(ByVal S As Srodowisko, ByVal Id As Integer, ByVal Pole As String)
-        S.Sql("INSERT INTO tw__Towar (tw_Id, tw_Symbol, tw_IdGrupa, tw_IdVatSp, tw_IdVatZak, tw_Pole2) VALUES (" & Id & ", 'T" & Id & "', 1, 1, 1, '" & Pole & "');" &
-              "INSERT INTO tw_Cena (tc_IdTowar, tc_CenaNetto1, tc_CenaNetto2) VALUES (" & Id & ", 20, 12.5); INSERT INTO tw_Stan VALUES (" & Id & ", 4);")
+    ''' <summary>
+    ''' Products T1..T<Ile> with the custom field "Tak", prices 20 and 12.5, and stock 4.
+    ''' </summary>
+    Private Sub Dodaj_Towary(ByVal S As Srodowisko, ByVal Ile As Integer)
+        For Id As Integer = 1 To Ile
+            S.Sql("INSERT INTO tw__Towar (tw_Id, tw_Symbol, tw_IdGrupa, tw_IdVatSp, tw_IdVatZak, tw_Pole2) VALUES (" & Id & ", 'T" & Id & "', 1, 1, 1, 'Tak');" &
+                  "INSERT INTO tw_Cena (tc_IdTowar, tc_CenaNetto1, tc_CenaNetto2) VALUES (" & Id & ", 20, 12.5); INSERT INTO tw_Stan VALUES (" & Id & ", 4);")
+        Next
     End Sub
 
     <Fact>
@@ -114,9 +118,7 @@ Public Class Testy
     Public Sub Eksport_pomija_towary_oznaczone_w_JK_Ztw_i_oznacza_wyeksportowane()
         Using S As New Srodowisko
             Ustaw_Eksport(S)
-            For Id As Integer = 1 To 3
-                Dodaj_Towar(S, Id, "Tak")
-            Next
+            Dodaj_Towary(S, 3)
             Dim F As Form1 = S.Okno()
             S.Sql("INSERT INTO JK_Ztw (Ztw_twID, Ztw_Pole, Ztw_Data, Ztw_Eksport) VALUES (1, 'p', '2026-01-01', 1), (1, 'p', '2026-01-01', 0), (2, 'p', '2026-01-01', 1);")
             Dim X As String = S.Eksport(F)
@@ -134,9 +136,7 @@ Public Class Testy
     Public Sub Eksport_demo_najwyzej_5_towarow_a_bez_pola_wlasnego_nic()
         Using S As New Srodowisko
             Ustaw_Eksport(S)
-            For Id As Integer = 1 To 6
-                Dodaj_Towar(S, Id, "Tak")
-            Next
+            Dodaj_Towary(S, 6)
             Dim F As Form1 = S.Okno()
             Assert.Equal(5, S.Eksport(F).Split({"<product>"}, StringSplitOptions.None).Length - 1)
             JK_Rejestry.Rejestr_Zapisz("Jakie pole własne musi mieć towar aby go eksportować?", "xxx")
@@ -149,7 +149,7 @@ Public Class Testy
     Public Sub Eksport_wysyla_na_FTP_a_blad_wysylki_loguje()
         Using S As New Srodowisko
             Ustaw_Eksport(S)
-            Dodaj_Towar(S, 1, "Tak")
+            Dodaj_Towary(S, 1)
             Dim Ftp As String = Path.Combine(S.Folder, "ftp")
             Directory.CreateDirectory(Path.Combine(Ftp, "sklep"))
             Dim Port As Integer = S.Uruchom("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p {0} -w -u jan -P tajne -d """ & Ftp & """")
@@ -173,7 +173,7 @@ Public Class Testy
     Public Sub Automat_eksportuje_co_interwal_i_zapisuje_zmieniony_interwal()
         Using S As New Srodowisko
             Ustaw_Eksport(S)
-            Dodaj_Towar(S, 1, "Tak")
+            Dodaj_Towary(S, 1)
             JK_Rejestry.Rejestr_Zapisz("Automat", 1)
             JK_Rejestry.Rejestr_Zapisz("Interwal", 3)
             Dim F As Form1 = S.Okno()
@@ -202,7 +202,7 @@ Public Class Testy
             F.CB_C1.Checked = True
             F.CB_StanMag.Checked = True
             F.Button_ZapiszKontrole.PerformClick()
-            Dodaj_Towar(S, 1, "Tak")
+            Dodaj_Towary(S, 1)
             Assert.Equal("0|0", S.Sql("SELECT group_concat(Ztw_Eksport, '|') FROM JK_Ztw WHERE Ztw_twID = 1;"))
             Assert.Contains("T1", S.Eksport(F))
             Assert.Equal("", S.Eksport(F))
