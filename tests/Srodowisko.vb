@@ -8,7 +8,7 @@ Public Class Srodowisko
     Public Baza As String = Path.Combine(Folder, "subiekt.sqlite")
     Public Serwer As String
     Private Procesy As New List(Of Process)
-    Private Okna As New List(Of Form)
+    Private Okna As New List(Of Form1)
 
     Public Sub New()
         Using Programy As RegistryKey = Registry.CurrentUser.CreateSubKey("Software")
@@ -100,7 +100,9 @@ Public Class Srodowisko
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each Forma As Form In Okna
+        For Each Forma As Form1 In Okna
+            ' Under Mono a disposed NotifyIcon stays visible and its finalizer fails at exit.
+            Forma.NotifyIcon1.Visible = False
             Forma.Close()
             Forma.Dispose()
         Next
