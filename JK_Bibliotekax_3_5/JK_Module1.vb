@@ -9,11 +9,11 @@ Public Module JK_Module1
     ''' The answer of JK_Czy_Demo from when the connection opened.
     ''' </summary>
     Public _Czy_Wersja_Demo As Boolean = True
-    Public _Polaczenie As String = ""
+    Private _Polaczenie As String = ""
     ''' <summary>
     ''' The connection settings shown first in the options window, label and default value.
     ''' </summary>
-    Public Par_Polaczenia As String()() = {New String() {"Serwer SQL", ""}, New String() {"Baza danych", ""},
+    Friend Par_Polaczenia As String()() = {New String() {"Serwer SQL", ""}, New String() {"Baza danych", ""},
                                            New String() {"Użytkownik SQL", "sa"}, New String() {"Hasło SQL", ""}}
 
     ''' <summary>
