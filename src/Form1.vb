@@ -183,7 +183,7 @@ Public Class Form1
     End Sub
     ''' <summary>
     ''' Writes an XML product entry for each qualifying product to Towary.XML and logs to
-    ''' LOG_Towary.TXT. It then flags the products in JK_Ztw and optionally uploads the file. _demo
+    ''' LOG_Towary.TXT. It then optionally uploads the file and flags the products in JK_Ztw. _demo
     ''' limits the export to five products.
     ''' </summary>
     Private Sub Eksportuj_Dane(ByVal _demo As Boolean)
@@ -300,13 +300,14 @@ Public Class Form1
         Me.Refresh()
         If Dane_Select.Rows.Count > 0 Then
             Dim Error_Komunikat As String = "Eksport przebiegł pomyślnie."
+            Dim plik As TextWriter = Nothing
 
             Try
 
                 Dim Linia As String
                 ' Towary.XML in the temporary folder is overwritten on each run and written as
                 ' UTF-8.
-                Dim plik As TextWriter = New StreamWriter(Sciezka & typ & ".XML".ToString, False, System.Text.Encoding.UTF8)
+                plik = New StreamWriter(Sciezka & typ & ".XML".ToString, False, System.Text.Encoding.UTF8)
 
                 Linia = ""
                 Linia += "<?xml version = ""1.0"" encoding = ""utf-8"" ?>" & vbCrLf
@@ -329,9 +330,9 @@ Public Class Form1
                     ' STWÓRZ LINIĘ DO PLIKU i go zapisz
 
                     Opis = "<product>" & vbCrLf
-                    Opis = Opis & "<producer>" & row("Producent") & "</producer> <!-- nazwa producenta -->" & vbCrLf
-                    Opis = Opis & "<catalogue_number>" & row("tw_DostSymbol") & "</catalogue_number> <!-- numer katalogowy producenta -->" & vbCrLf
-                    Opis = Opis & "<ean>" & row("tw_PodstKodKresk") & "</ean> <!-- ean -->" & vbCrLf
+                    Opis = Opis & "<producer>" & System.Security.SecurityElement.Escape(row("Producent").ToString) & "</producer> <!-- nazwa producenta -->" & vbCrLf
+                    Opis = Opis & "<catalogue_number>" & System.Security.SecurityElement.Escape(row("tw_DostSymbol").ToString) & "</catalogue_number> <!-- numer katalogowy producenta -->" & vbCrLf
+                    Opis = Opis & "<ean>" & System.Security.SecurityElement.Escape(row("tw_PodstKodKresk").ToString) & "</ean> <!-- ean -->" & vbCrLf
                     ' Prices get two decimals and any comma becomes a dot, so a Polish-locale
                     ' 12,50 is written as 12.50. Both price elements carry the sales VAT rate
                     ' (VATs), formatted without decimals, e.g. 23.
@@ -346,12 +347,6 @@ Public Class Form1
                     Opis = Opis & "</product>" & vbCrLf
                     plik.Write(Opis)
                     TS_Lewy.Refresh()
-                    ' Flags every JK_Ztw row of this product as exported, so it drops out of the
-                    ' next run until a trigger adds a fresh 0 row. A product with no JK_Ztw rows
-                    ' has nothing to flag and stays eligible on every run. The flag is set as each
-                    ' product is written, before the file is closed or sent, so a later FTP error
-                    ' does not clear it.
-                    Tabela_WykonajPolecenie("update JK_Ztw set Ztw_Eksport=1 where Ztw_twID=" & row("tw_Id"), False)
                 Next
 
 
@@ -393,6 +388,13 @@ Public Class Form1
                         strz.Close()
                         strz.Dispose()
                     End If
+                    ' Flags every JK_Ztw row of each product as exported, so it drops out of the
+                    ' next run until a trigger adds a fresh 0 row. A product with no JK_Ztw rows
+                    ' has nothing to flag and stays eligible on every run. The flags are set only
+                    ' once the file is written and sent, so a failed export leaves them at 0.
+                    For Each row As DataRow In Dane_Select.Rows
+                        Tabela_WykonajPolecenie("update JK_Ztw set Ztw_Eksport=1 where Ztw_twID=" & row("tw_Id"), False)
+                    Next
                     NotifyIcon1.ShowBalloonTip(1500, Me.Text, "Zakończono eksport danych." & vbCrLf & vbCrLf & Error_Komunikat, ToolTipIcon.Info)
                     Log.WriteLine(Format(Now(), "yyyy-MM-dd HH:mm:ss") & " ; " & "Zakończono eksport danych." & Error_Komunikat)
                 Catch ex As Exception
@@ -403,7 +405,8 @@ Public Class Form1
                     Log.WriteLine(Format(Now(), "yyyy-MM-dd HH:mm:ss") & " ; " & "Zakończono eksport danych." & Error_Komunikat)
                 End Try
 
-            Catch ex As IOException
+            Catch ex As Exception
+                If plik IsNot Nothing Then plik.Close()
                 Error_Komunikat = "Eksport z błędami!" & vbCrLf & ex.Message
                 NotifyIcon1.ShowBalloonTip(150000, Me.Text, "Zakończono eksport danych." & vbCrLf & vbCrLf & Error_Komunikat, ToolTipIcon.Info)
                 Log.WriteLine(Format(Now(), "yyyy-MM-dd HH:mm:ss") & " ; " & "Zakończono eksport danych." & Error_Komunikat)

@@ -100,7 +100,8 @@ Public Class Testy
                   " VALUES (1, 'A1', '5901234', 'K-1', 3, 1, 1, 2, 7, 'Tak'), (2, 'B2', '', '', 0, 1, 1, 1, NULL, 'Nie');" &
                   "INSERT INTO tw_Cena (tc_IdTowar, tc_CenaNetto1, tc_CenaNetto2) VALUES (1, 20, 12.5), (2, 1, 1);" &
                   "INSERT INTO tw_Stan VALUES (1, 2), (1, 3.5);")
-            Dim X As String = S.Eksport(S.Okno())
+            Dim F As Form1 = S.Okno()
+            Dim X As String = S.Eksport(F)
             Assert.Contains("<producer>Producent SA</producer>", X)
             Assert.Contains("<catalogue_number>K-1</catalogue_number>", X)
             Assert.Contains("<ean>5901234</ean>", X)
@@ -111,6 +112,16 @@ Public Class Testy
             Assert.Equal(1, X.Split({"<product>"}, StringSplitOptions.None).Length - 1)
             Assert.Contains("Eksportuję towar A1", S.Log)
             Assert.DoesNotContain("B2", S.Log)
+
+            S.Sql("UPDATE adr__Ewid SET adr_Nazwa = 'Kowalski & Syn <PL>'; UPDATE tw__Towar SET tw_DostSymbol = 'K&1';")
+            Dim Xml As New Xml.XmlDocument
+            Xml.LoadXml(S.Eksport(F))
+            Assert.Equal("Kowalski & Syn <PL>", Xml.SelectSingleNode("//producer").InnerText)
+            Assert.Equal("K&1", Xml.SelectSingleNode("//catalogue_number").InnerText)
+
+            JK_Rejestry.Rejestr_Zapisz("Nazwa ceny buy_price_netto", "Hurtowa")
+            S.Eksport(F)
+            Assert.Contains("Eksport z błędami!", S.Log)
         End Using
     End Sub
 
@@ -164,8 +175,10 @@ Public Class Testy
             Assert.Contains("Eksport przebiegł pomyślnie.", S.Log)
 
             JK_Rejestry.Rejestr_Zapisz("Hasło FTP", "złe")
+            S.Sql("INSERT INTO JK_Ztw (Ztw_twID, Ztw_Pole, Ztw_Data, Ztw_Eksport) VALUES (1, 'p', '2026-01-01', 0);")
             Assert.Contains("T1", S.Eksport(F))
             Assert.Contains("Eksport z błędami!", S.Log)
+            Assert.Equal("0", S.Sql("SELECT Ztw_Eksport FROM JK_Ztw;"))
         End Using
     End Sub
 
