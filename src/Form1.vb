@@ -190,8 +190,8 @@ Public Class Form1
         Dim typ As String = "Towary"
         Dim pole As String
         Dim Nr_Kolumny As Integer
-        Dim CenaPodstKatalogowa As String
-        Dim CenaPodstBuda As String
+        Dim nazwa_buy_price_netto As String
+        Dim nazwa_catalog_price_netto As String
         Dim nr_catalog_price_netto As Integer
         Dim nr_buy_price_netto As Integer
         Dim Sciezka As String = JK_Rejestry.Rejestr_Odczytaj("Folder tymczasowy plików eksportu")
@@ -239,12 +239,12 @@ Public Class Form1
         ' Maps the price name stored under the buy_price_netto key to its slot among
         ' twp_NazwaCeny1..10; the result is 0 when the name is empty or matches none. Example: a
         ' match in twp_NazwaCeny2 selects tc_CenaNetto2 as buy_price_netto.
-        CenaPodstKatalogowa = JK_Rejestry.Rejestr_Odczytaj("Nazwa ceny buy_price_netto").ToString.ToUpper.Trim
+        nazwa_buy_price_netto = JK_Rejestry.Rejestr_Odczytaj("Nazwa ceny buy_price_netto").ToString.ToUpper.Trim
         nr_buy_price_netto = 0
-        If Not CenaPodstKatalogowa = "" Then
+        If Not nazwa_buy_price_netto = "" Then
             Dim DG_Select As DataTable = Tabela_Select("twp_NazwaCeny1, twp_NazwaCeny2, twp_NazwaCeny3, twp_NazwaCeny4, twp_NazwaCeny5, twp_NazwaCeny6, twp_NazwaCeny7, twp_NazwaCeny8, twp_NazwaCeny9, twp_NazwaCeny10", "tw_Parametr", "", "", False)
             For k As Integer = 0 To 9
-                If DG_Select.Rows(0)(k).ToString.ToUpper.Trim = CenaPodstKatalogowa Then
+                If DG_Select.Rows(0)(k).ToString.ToUpper.Trim = nazwa_buy_price_netto Then
                     nr_buy_price_netto = k + 1
                     Exit For
                 End If
@@ -252,12 +252,12 @@ Public Class Form1
         End If
 
         ' Same lookup for the catalogue_price_netto name; 0 when it is empty or not found.
-        CenaPodstBuda = JK_Rejestry.Rejestr_Odczytaj("Nazwa ceny catalogue_price_netto").ToString.ToUpper.Trim
+        nazwa_catalog_price_netto = JK_Rejestry.Rejestr_Odczytaj("Nazwa ceny catalogue_price_netto").ToString.ToUpper.Trim
         nr_catalog_price_netto = 0
-        If Not CenaPodstBuda = "" Then
+        If Not nazwa_catalog_price_netto = "" Then
             Dim DG_Select As DataTable = Tabela_Select("twp_NazwaCeny1, twp_NazwaCeny2, twp_NazwaCeny3, twp_NazwaCeny4, twp_NazwaCeny5, twp_NazwaCeny6, twp_NazwaCeny7, twp_NazwaCeny8, twp_NazwaCeny9, twp_NazwaCeny10", "tw_Parametr", "", "", False)
             For k As Integer = 0 To 9
-                If DG_Select.Rows(0)(k).ToString.ToUpper.Trim = CenaPodstBuda Then
+                If DG_Select.Rows(0)(k).ToString.ToUpper.Trim = nazwa_catalog_price_netto Then
                     nr_catalog_price_netto = k + 1
                     Exit For
                 End If
