@@ -510,8 +510,8 @@ Public Class Form1
         ' Dodawanie triggerów
 
 
-        Dim __Table As Boolean = Tabela_Select("*", "sys.objects", "object_id = OBJECT_ID(N'[dbo].[JK_Stan_InsertUpdate_Trigger]') AND type in (N'TR')", "", False).Rows.Count = 0
-        If __Table = True Then
+        Dim Brak_Triggera_Stan As Boolean = Tabela_Select("*", "sys.objects", "object_id = OBJECT_ID(N'[dbo].[JK_Stan_InsertUpdate_Trigger]') AND type in (N'TR')", "", False).Rows.Count = 0
+        If Brak_Triggera_Stan = True Then
             Dim sql_tr As String
             sql_tr = ""
             sql_tr = sql_tr & "CREATE TRIGGER [dbo].[JK_Stan_InsertUpdate_Trigger]" & vbCrLf
@@ -524,8 +524,8 @@ Public Class Form1
             Tabela_WykonajPolecenie(sql_tr, False)
         End If
 
-        Dim __TriggerPriceInsert As Boolean = Tabela_Select("*", "sys.objects", "object_id = OBJECT_ID(N'[dbo].[JK_Cena_InsertUpdate_Trigger]') AND type in (N'TR')", "", False).Rows.Count = 0
-        If __TriggerPriceInsert = True Then
+        Dim Brak_Triggera_Cena As Boolean = Tabela_Select("*", "sys.objects", "object_id = OBJECT_ID(N'[dbo].[JK_Cena_InsertUpdate_Trigger]') AND type in (N'TR')", "", False).Rows.Count = 0
+        If Brak_Triggera_Cena = True Then
             Dim sql_tr As String
             sql_tr = ""
             sql_tr = sql_tr & "CREATE TRIGGER [dbo].[JK_Cena_InsertUpdate_Trigger]" & vbCrLf
@@ -538,8 +538,8 @@ Public Class Form1
             Tabela_WykonajPolecenie(sql_tr, False)
         End If
 
-        Dim __Towar As Boolean = Tabela_Select("*", "sys.objects", "object_id = OBJECT_ID(N'[dbo].[JK_Towar_InsertUpdate_Trigger]') AND type in (N'TR')", "", False).Rows.Count = 0
-        If __Towar = True Then
+        Dim Brak_Triggera_Towar As Boolean = Tabela_Select("*", "sys.objects", "object_id = OBJECT_ID(N'[dbo].[JK_Towar_InsertUpdate_Trigger]') AND type in (N'TR')", "", False).Rows.Count = 0
+        If Brak_Triggera_Towar = True Then
             Dim sql_tr As String
             sql_tr = ""
             sql_tr = sql_tr & "CREATE TRIGGER [dbo].[JK_Towar_InsertUpdate_Trigger]" & vbCrLf
