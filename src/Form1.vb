@@ -153,9 +153,6 @@ Public Class Form1
     End Sub
 
     Private Sub Timer1_Tick(sender As System.Object, e As System.EventArgs) Handles Timer1.Tick
-        Dim koment As String
-        koment = TSL_Status.Text
-
         Me.Refresh()
         TS_Lewy.Refresh()
         ' Both timers stop before the export because Eksportuj_Dane calls Application.DoEvents,
@@ -198,7 +195,6 @@ Public Class Form1
         Dim Select_Top As String
         Dim Dane_Select As DataTable
         Dim Where As String
-        Dim Dodatkowe_Parametry As String
         Dim SQL As String
 
         ' Adds a trailing backslash unless the last backslash is the first character. Example:
@@ -206,7 +202,7 @@ Public Class Form1
         If InStrRev(Sciezka, "\") <> 1 Then Sciezka = Sciezka & "\"
         Dim Log As TextWriter
         ' The log is recreated on each run, so it holds only the latest export.
-        Log = New StreamWriter((Sciezka & "LOG_" & typ & ".TXT").ToString)
+        Log = New StreamWriter(Sciezka & "LOG_" & typ & ".TXT")
 
 
         Me.Refresh()
@@ -307,7 +303,7 @@ Public Class Form1
                 Dim Linia As String
                 ' Towary.XML in the temporary folder is overwritten on each run and written as
                 ' UTF-8.
-                plik = New StreamWriter(Sciezka & typ & ".XML".ToString, False, System.Text.Encoding.UTF8)
+                plik = New StreamWriter(Sciezka & typ & ".XML", False, System.Text.Encoding.UTF8)
 
                 Linia = ""
                 Linia += "<?xml version = ""1.0"" encoding = ""utf-8"" ?>" & vbCrLf
@@ -316,7 +312,6 @@ Public Class Form1
                 Linia += "<product_list generated = """ & Format(Now, "yyyy-MM-dd") & "T" & Format(Now, "HH:mm:ss") & "Z" & """ valid_to = """ & Format(Now, "yyyy-MM-dd") & "T" & Format(Now, "HH:mm:ss") & "Z" & """ > <!-- lista produktów-->" & vbCrLf
                 plik.Write(Linia)
                 Dim Opis As String
-                Dim kom As String
 
 
                 For Each row As DataRow In Dane_Select.Rows
@@ -325,7 +320,6 @@ Public Class Form1
                     TS_Lewy.Refresh()
                     NotifyIcon1.ShowBalloonTip(1500, Me.Text, "Rozpoczynam eksport danych..." & vbCrLf & vbCrLf & "Eksportuję towar " & row("tw_Symbol"), ToolTipIcon.Info)
                     Log.WriteLine(Format(Now(), "yyyy-MM-dd HH:mm:ss") & " ; " & "Eksportuję towar " & row("tw_Symbol"))
-                    kom = ""
 
                     ' STWÓRZ LINIĘ DO PLIKU i go zapisz
 
@@ -336,8 +330,8 @@ Public Class Form1
                     ' Prices get two decimals and any comma becomes a dot, so a Polish-locale
                     ' 12,50 is written as 12.50. Both price elements carry the sales VAT rate
                     ' (VATs), formatted without decimals, e.g. 23.
-                    Opis = Opis & "<buy_price_netto vat = """ & Format(row("VATs"), "#0") & """ currency = ""PLN"" >" & Format(row("buy_price_netto"), "#########0.00").ToString.Replace(",", ".") & "</buy_price_netto> <!-- cena zakupu netto w PLN dla firmy handlowej-->" & vbCrLf
-                    Opis = Opis & "<catalogue_price_netto vat = """ & Format(row("VATs"), "#0") & """ currency = ""PLN"" >" & Format(row("catalogue_price_netto"), "#########0.00").ToString.Replace(",", ".") & "</catalogue_price_netto> <!-- sugerowana cena detaliczna netto -->" & vbCrLf
+                    Opis = Opis & "<buy_price_netto vat = """ & Format(row("VATs"), "#0") & """ currency = ""PLN"" >" & Format(row("buy_price_netto"), "#########0.00").Replace(",", ".") & "</buy_price_netto> <!-- cena zakupu netto w PLN dla firmy handlowej-->" & vbCrLf
+                    Opis = Opis & "<catalogue_price_netto vat = """ & Format(row("VATs"), "#0") & """ currency = ""PLN"" >" & Format(row("catalogue_price_netto"), "#########0.00").Replace(",", ".") & "</catalogue_price_netto> <!-- sugerowana cena detaliczna netto -->" & vbCrLf
                     Opis = Opis & "<discount>0</discount> <!-- rabat w % od sugerowanej ceny detalicznej netto dla firmy-->" & vbCrLf
                     ' Stock is written without decimals.
                     Opis = Opis & "<storehouse_counter>" & Format(row("Stan"), "########0") & "</storehouse_counter> <!-- stan magazynowy -->" & vbCrLf
@@ -381,7 +375,7 @@ Public Class Form1
 
                         Dim b1() As Byte
                         Dim strz As Stream
-                        b1 = File.ReadAllBytes((Sciezka & typ & ".XML").ToString)
+                        b1 = File.ReadAllBytes(Sciezka & typ & ".XML")
 
                         strz = reqFTP.GetRequestStream
                         strz.Write(b1, 0, b1.Length)
