@@ -459,7 +459,7 @@ Public Class Form1
     ''' <summary>
     ''' Only stores the choice; it does not switch the timers.
     ''' </summary>
-    Private Sub CheckBox1_CheckedChanged_1(sender As System.Object, e As System.EventArgs) Handles CB_Automat.CheckedChanged
+    Private Sub CB_Automat_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles CB_Automat.CheckedChanged
         If _load Then Exit Sub
         JK_Rejestry.Rejestr_Zapisz("Automat", IIf(CB_Automat.Checked, 1, 0))
     End Sub
