@@ -132,7 +132,7 @@ Public Class Testy
             Dodaj_Towary(S, 3)
             Dim F As Form1 = S.Okno()
             S.Sql("INSERT INTO JK_Ztw (Ztw_twID, Ztw_Pole, Ztw_Data, Ztw_Eksport) VALUES (1, 'p', '2026-01-01', 1), (1, 'p', '2026-01-01', 0), (2, 'p', '2026-01-01', 1);")
-            Dim X As String = S.Eksport(F)
+            S.Eksport(F)
             Assert.Contains("T1", S.Log)
             Assert.DoesNotContain("T2", S.Log)
             Assert.Contains("T3", S.Log)
